@@ -1,8 +1,9 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Drives Form1 the way a user does. Each test starts from empty settings, folders of its own
-''' under the temp folder and no synclog.txt; a launch that quits the program runs the built exe.
+''' Drives Form1 the way a user does. Each test starts with folders of its own under the temp
+''' folder saved as source and destination, auto sync off and no synclog.txt; a launch that quits
+''' the program runs the built exe.
 ''' </summary>
 Public Class Form1Tests
     Implements IDisposable
@@ -14,7 +15,7 @@ Public Class Form1Tests
     Private Window As Sync_Folders.Form1
 
     Public Sub New()
-        SaveSettings("", "", "False", "False")
+        SaveSettings(Source, Destination, "False", "False")
         Directory.CreateDirectory(Path.Combine(Source, "sub"))
         File.WriteAllText(Path.Combine(Source, "a.txt"), "one")
         File.WriteAllText(Path.Combine(Source, "sub", "b.txt"), "two")
@@ -135,7 +136,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub SyncNow_CopiesNewAndChangedFilesAndKeepsTheRest()
-        SaveSettings(Source, Destination, "False", "False")
         OpenForm()
         Assert.Equal({"Sync Complete"}, Answering(Sub() Window.Button3.PerformClick()))
         Assert.Equal("two", File.ReadAllText(Path.Combine(Destination, "sub", "b.txt")))
@@ -168,7 +168,6 @@ Public Class Form1Tests
         For i As Integer = 1 To 20
             File.WriteAllText(Path.Combine(Source, $"{i}.txt"), "")
         Next
-        SaveSettings(Source, Destination, "False", "False")
         OpenForm()
         Window.CheckBox1.Checked = True
         Using escape As New Timer With {.Interval = 1}
@@ -207,7 +206,6 @@ Public Class Form1Tests
     Public Sub ShutDownWhenFinished_SchedulesShutdown_CancelAbortsIt()
         Dim calls As String = Path.Combine(Temp, "shutdown.log")
         Environment.SetEnvironmentVariable("SHUTDOWN_LOG", calls)
-        SaveSettings(Source, Destination, "False", "False")
         OpenForm()
         Window.CheckBox1.Checked = True
         Window.CheckBox2.Checked = True
