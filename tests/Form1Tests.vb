@@ -218,16 +218,25 @@ Public Class Form1Tests
         Assert.True(WaitFor(Function() File.ReadAllText(calls) = "/s /t 30" & vbLf & "/a" & vbLf, 5))
     End Sub
 
-    <Fact>
-    Public Sub MinimizedLaunch_WithAutoSync_CountsDownSyncsAndQuits()
+    ' Launches the built exe with auto sync saved, waits for it to quit after its sync, and
+    ' returns its synclog.
+    Private Function AutoSyncLaunch(arguments As String) As String
         SaveSettings(Source, Destination, "True", "False")
-        File.Delete(Path.Combine(Path.GetDirectoryName(ExePath), "synclog.txt"))
-        Using program As Process = StartProgram("--minimized")
+        Using program As Process = StartProgram(arguments)
             Assert.True(program.WaitForExit(30000))
         End Using
         Assert.True(File.Exists(Path.Combine(Destination, "sub", "b.txt")))
-        Assert.Contains("Application started in minimized mode", LogIn(Path.GetDirectoryName(ExePath)))
-        Assert.Contains("Auto-quitting application after successful sync", LogIn(Path.GetDirectoryName(ExePath)))
+        Return LogIn(Path.GetDirectoryName(ExePath))
+    End Function
+
+    <Fact>
+    Public Sub AutoSyncLaunch_CountsDownSyncsAndQuits()
+        Assert.Contains("Auto-quitting application after successful sync", AutoSyncLaunch(""))
+    End Sub
+
+    <Fact>
+    Public Sub MinimizedLaunch_LogsItAndQuitsAfterItsSync()
+        Assert.Contains("Application started in minimized mode", AutoSyncLaunch("--minimized"))
     End Sub
 
     <Fact>
