@@ -9,6 +9,7 @@ Public Class Form1
     Private shutdownCountdown As Integer = 30
     Private isShuttingDown As Boolean = False
     Private startMinimized As Boolean = False
+    Private isSyncing As Boolean = False
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         FolderBrowserDialog1.Description = "Select Source Folder"
@@ -233,6 +234,8 @@ Public Class Form1
     Private Sub PerformSync()
         ' Flags are reset on every run, and Button3_Click reads syncSucceeded after this returns
         ' to decide whether to show the success dialog.
+        ' SyncDirectory pumps messages, so a click, Ctrl+S or Timer1 may call this mid-sync.
+        If isSyncing Then Return
         syncCancelled = False
         syncSucceeded = False
         Dim sourcePath As String = TextBox1.Text.Trim()
@@ -271,6 +274,7 @@ Public Class Form1
         End If
 
         Try
+            isSyncing = True
             ' Ensure destination folder exists
             If Not Directory.Exists(destPath) Then
                 Directory.CreateDirectory(destPath)
@@ -317,6 +321,8 @@ Public Class Form1
                 WriteLog("Auto-quitting application after sync error")
                 Application.Exit()
             End If
+        Finally
+            isSyncing = False
         End Try
     End Sub
 
@@ -450,9 +456,10 @@ Public Class Form1
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         ' Start sync immediately
+        If Not isShuttingDown Then Timer1.Stop() ' in place of a pending automatic sync
         ToolStripStatusLabel1.Text = "Syncing..."
         ' PerformSync runs synchronously and returns only after the sync has finished, failed or
-        ' been cancelled.
+        ' been cancelled, or at once while another sync is running.
         PerformSync()
 
         ' Show confirmation on success (provides user feedback)

@@ -148,6 +148,13 @@ Public Class Form1Tests
         Assert.True(File.Exists(Path.Combine(Destination, "extra.txt")))
         Assert.Contains($"Skipped (identical): {Path.Combine(Source, "sub", "b.txt")}", LogIn(Application.StartupPath))
         Assert.Equal("Sync completed successfully", Status)
+
+        ' Pressed again mid-sync and during an auto sync countdown, it still syncs once.
+        Window.CheckBox1.Checked = True
+        Window.BeginInvoke(Sub() Window.Button3.PerformClick())
+        Assert.Equal({"Sync Complete"}, Answering(Sub() Window.Button3.PerformClick()))
+        WaitFor(Function() False, 1.2)
+        Assert.Equal("Sync completed successfully", Status)
     End Sub
 
     <Fact>
