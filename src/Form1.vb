@@ -423,7 +423,7 @@ Public Class Form1
         ' If file sizes match, compare file hashes
         Try
             ' If hashes don't match, copy
-            Return GetFileCRC(sourceFile) <> GetFileCRC(destFile)
+            Return GetFileHash(sourceFile) <> GetFileHash(destFile)
         Catch ex As Exception
             ' If the hash check fails, compare last write times
             WriteLog($"CRC check failed for {sourceFile}, using size comparison")
@@ -433,7 +433,7 @@ Public Class Form1
         End Try
     End Function
 
-    Private Function GetFileCRC(filePath As String) As String
+    Private Function GetFileHash(filePath As String) As String
         Using md5 As System.Security.Cryptography.MD5 = System.Security.Cryptography.MD5.Create()
             Using stream As FileStream = File.OpenRead(filePath)
                 Dim hash As Byte() = md5.ComputeHash(stream)
