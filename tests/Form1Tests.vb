@@ -39,7 +39,7 @@ Public Class Form1Tests
         Return GetSetting("OneMoreSync", "Settings", key, Nothing)
     End Function
 
-    Private Shared Function LogIn(folder As String) As String
+    Private Shared Function ReadSyncLog(folder As String) As String
         Return File.ReadAllText(Path.Combine(folder, "synclog.txt"))
     End Function
 
@@ -139,14 +139,14 @@ Public Class Form1Tests
         OpenForm()
         Assert.Equal({"Sync Complete"}, Answering(Sub() Window.Button3.PerformClick()))
         Assert.Equal("two", File.ReadAllText(Path.Combine(Destination, "sub", "b.txt")))
-        Assert.Contains($"Created destination folder: {Destination}", LogIn(Application.StartupPath))
+        Assert.Contains($"Created destination folder: {Destination}", ReadSyncLog(Application.StartupPath))
 
         File.WriteAllText(Path.Combine(Source, "a.txt"), "ONE")
         File.WriteAllText(Path.Combine(Destination, "extra.txt"), "")
         Assert.Equal({"Sync Complete"}, Answering(Sub() PressKey(Keys.Control Or Keys.S)))
         Assert.Equal("ONE", File.ReadAllText(Path.Combine(Destination, "a.txt")))
         Assert.True(File.Exists(Path.Combine(Destination, "extra.txt")))
-        Assert.Contains($"Skipped (identical): {Path.Combine(Source, "sub", "b.txt")}", LogIn(Application.StartupPath))
+        Assert.Contains($"Skipped (identical): {Path.Combine(Source, "sub", "b.txt")}", ReadSyncLog(Application.StartupPath))
         Assert.Equal("Sync completed successfully", Status)
 
         ' Pressed again mid-sync and during an auto sync countdown, it still syncs once.
@@ -233,7 +233,7 @@ Public Class Form1Tests
             Assert.True(program.WaitForExit(30000))
         End Using
         Assert.True(File.Exists(Path.Combine(Destination, "sub", "b.txt")))
-        Return LogIn(Path.GetDirectoryName(ExePath))
+        Return ReadSyncLog(Path.GetDirectoryName(ExePath))
     End Function
 
     <Fact>
@@ -250,6 +250,6 @@ Public Class Form1Tests
     Public Sub F1_WithoutABrowser_LogsAndShowsTheError()
         OpenForm()
         Assert.Equal({"Error"}, Answering(Sub() PressKey(Keys.F1)))
-        Assert.Contains("Failed to open help URL: ", LogIn(Application.StartupPath))
+        Assert.Contains("Failed to open help URL: ", ReadSyncLog(Application.StartupPath))
     End Sub
 End Class
